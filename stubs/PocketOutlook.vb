@@ -40,9 +40,14 @@ Namespace Microsoft.WindowsMobile.PocketOutlook
             End Get
         End Property
 
+        Private ReadOnly Property Outbox As String
+            Get
+                Return Path.Combine(Folder, "Outbox")
+            End Get
+        End Property
+
         Public Sub Send(ByVal message As EmailMessage)
-            Dim outbox As String = Path.Combine(Folder, "Outbox")
-            Directory.CreateDirectory(outbox)
+            Directory.CreateDirectory(Outbox)
             Using mail As New MailMessage()
                 mail.From = New MailAddress(Environment.UserName & "@localhost", Name)
                 For Each r As Recipient In message.To
@@ -55,17 +60,16 @@ Namespace Microsoft.WindowsMobile.PocketOutlook
                 Next
                 Dim client As New SmtpClient()
                 client.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory
-                client.PickupDirectoryLocation = outbox
+                client.PickupDirectoryLocation = Outbox
                 client.Send(mail)
             End Using
         End Sub
 
         Friend Sub Synchronize()
-            Dim outbox As String = Path.Combine(Folder, "Outbox")
             Dim sent As String = Path.Combine(Folder, "Sent")
             Directory.CreateDirectory(sent)
-            If Not Directory.Exists(outbox) Then Return
-            For Each f As String In Directory.GetFiles(outbox)
+            If Not Directory.Exists(Outbox) Then Return
+            For Each f As String In Directory.GetFiles(Outbox)
                 File.Move(f, Path.Combine(sent, Path.GetFileName(f)))
             Next
         End Sub

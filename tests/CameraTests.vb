@@ -3,8 +3,7 @@ Public Class CameraTests
     ' Takes a photo of the given size with the Camera menu; returns the size of the CAM.jpg it saved.
     Private Function TakePhoto(ByVal mode As Integer, ByVal width As Integer, ByVal height As Integer) As Size
         Dim folder As String = NewFolder()
-        SavePhoto(folder & "/picture.jpg", width, height)
-        Environment.SetEnvironmentVariable("CAMERA_PICTURE", folder & "/picture.jpg")
+        PointCamera(folder, width, height)
         Using window As New Form2(folder, mode, 640, 480, 25, "Work", "to@example.com")
             window.MenuItem2.PerformClick()
         End Using
@@ -39,8 +38,7 @@ Public Class CameraTests
     <Fact>
     Public Sub PaintDrawsPhotoFittedAndCentredAboveSubject()
         Dim folder As String = NewFolder()
-        SavePhoto(folder & "/picture.jpg", 100, 400)
-        Environment.SetEnvironmentVariable("CAMERA_PICTURE", folder & "/picture.jpg")
+        PointCamera(folder, 100, 400)
         Using window As New Form2(folder, 0, 640, 480, 25, "Work", "to@example.com")
             window.Show()
             Dim middle As Point = window.PointToScreen(New Point(window.ClientSize.Width \ 2, window.TextBox1.Top \ 2))

@@ -3,8 +3,7 @@ Public Class StartTests
     <Fact>
     Public Sub OpensEmptyWindowFromSevenSettingsElsePrintsUsage()
         Dim folder As String = NewFolder()
-        SavePhoto(folder & "/picture.jpg", 200, 100)
-        Environment.SetEnvironmentVariable("CAMERA_PICTURE", folder & "/picture.jpg")
+        PointCamera(folder, 200, 100)
         Dim seen As String = Nothing
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()

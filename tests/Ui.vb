@@ -13,6 +13,12 @@ Module Ui
         End Using
     End Sub
 
+    ' Points the camera stand-in at a new red photo of the given size in the folder.
+    Sub PointCamera(ByVal folder As String, ByVal width As Integer, ByVal height As Integer)
+        SavePhoto(folder & "/picture.jpg", width, height)
+        Environment.SetEnvironmentVariable("CAMERA_PICTURE", folder & "/picture.jpg")
+    End Sub
+
     ' Clicks a menu item, closing each message box it shows; returns their texts joined by "|".
     Function Click(ByVal item As MenuItem) As String
         Dim shown As New List(Of String)

@@ -60,6 +60,7 @@ ByVal RSn_RedY As Single, ByVal RSn_RedPer As Single, ByVal RS_MAC As String, By
             Src1 = New Bitmap(fs)
         Catch ex As Exception
             ' Until a photo has been taken there is no CAM.jpg, so nothing is drawn.
+            If fs IsNot Nothing Then fs.Close()
             Exit Sub
         End Try
 
@@ -255,23 +256,24 @@ ByVal RSn_RedY As Single, ByVal RSn_RedPer As Single, ByVal RS_MAC As String, By
     Private Function SendMsg(ByVal MSG As EmailMessage) As Boolean
 
         '全てのメールアカウントを取得するセッションを生成
-        Dim Session As New Microsoft.WindowsMobile.PocketOutlook.OutlookSession()
-        '全てのメールアカウントに対して
-        For Each ThisAccount As EmailAccount In Session.EmailAccounts
-            ' The account is matched by exact name, and the first match is used.
-            If ThisAccount.Name = S_MAC Then
+        Using Session As New Microsoft.WindowsMobile.PocketOutlook.OutlookSession()
+            '全てのメールアカウントに対して
+            For Each ThisAccount As EmailAccount In Session.EmailAccounts
+                ' The account is matched by exact name, and the first match is used.
+                If ThisAccount.Name = S_MAC Then
 
-                Try
-                    ThisAccount.Send(MSG)
-                Catch ex As Exception
-                    MsgBox("送信処理失敗")
-                    Return False
-                End Try
+                    Try
+                        ThisAccount.Send(MSG)
+                    Catch ex As Exception
+                        MsgBox("送信処理失敗")
+                        Return False
+                    End Try
 
-                Return True
+                    Return True
 
-            End If
-        Next
+                End If
+            Next
+        End Using
 
         ' Returns False without a message of its own when no account has the name S_MAC.
         Return False

@@ -77,6 +77,7 @@ Namespace Microsoft.WindowsMobile.PocketOutlook
     End Class
 
     Public Class OutlookSession
+        Implements IDisposable
 
         Public ReadOnly Property EmailAccounts As New List(Of EmailAccount)
 
@@ -88,17 +89,23 @@ Namespace Microsoft.WindowsMobile.PocketOutlook
             Next
         End Sub
 
+        ' The stand-in holds no messaging session of the device's, so there is nothing to release.
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+
     End Class
 
     Public Class MessagingApplication
 
         Public Shared Sub Synchronize(ByVal accountName As String)
-            For Each account As EmailAccount In New OutlookSession().EmailAccounts
-                If account.Name = accountName Then
-                    account.Synchronize()
-                    Return
-                End If
-            Next
+            Using session As New OutlookSession()
+                For Each account As EmailAccount In session.EmailAccounts
+                    If account.Name = accountName Then
+                        account.Synchronize()
+                        Return
+                    End If
+                Next
+            End Using
             Throw New ArgumentException("No mail account named " & accountName)
         End Sub
 

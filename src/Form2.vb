@@ -169,8 +169,8 @@ ByVal RSn_RedY As Single, ByVal RSn_RedPer As Single, ByVal RS_MAC As String, By
                            CInt(Sn_RedY))
         Dim rectSrc = New Rectangle( _
                           0, 0, _
-                          CInt(Src1.Width), _
-                          CInt(Src1.Height))
+                          Src1.Width, _
+                          Src1.Height)
 
         g.DrawImage(Src1, rectDst1, rectSrc, GraphicsUnit.Pixel)
 

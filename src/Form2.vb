@@ -226,12 +226,12 @@ ByVal RSn_RedY As Single, ByVal RSn_RedPer As Single, ByVal RS_MAC As String, By
         Msg.Attachments.Add(msgAttachment)
 
         '送信処理呼び出し
-        Dim bl_Sdend As Boolean
+        Dim bl_Send As Boolean
         ' On a send exception, SendMsg has already shown one message, and a second one follows
         ' here.
-        bl_Sdend = SendMsg(Msg)
+        bl_Send = SendMsg(Msg)
 
-        If bl_Sdend = False Then
+        If bl_Send = False Then
 
             MsgBox("送信処理失敗" & vbCrLf & "ACの設定を確認してください。")
 
